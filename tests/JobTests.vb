@@ -1,5 +1,3 @@
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' ../shared/JOBS.md のジョブを実際のフォームで確認する
 ''' </summary>
@@ -168,7 +166,7 @@ Public Class JobTests
         End Using
 
         ' 05 秒で実行する(設定を読まなければ既定の 10 秒)
-        Assert.InRange(objWatch.Elapsed.TotalSeconds, 3, 9.5)
+        Assert.InRange(objWatch.Elapsed.TotalSeconds, 3, 8)
         Assert.Empty(Directory.GetFileSystemEntries(mTemp))
         Dim strLog = File.ReadAllText(mAppDataFile("obviLor", "aldafenTempFolderCleanLog(User).txt"))
         Assert.Contains(vbTab & "Delete Count:1" & vbTab & "Delete Size:3 byte", strLog)
