@@ -468,7 +468,7 @@ Public Class frmTempFolderCleaner
             End Using
         End If
 
-        Using objWriter As StreamWriter = System.IO.File.AppendText(strFile)
+        Using objWriter As StreamWriter = New StreamWriter(strFile, True, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
             Try
                 objWriter.WriteLine(strData)
