@@ -168,8 +168,7 @@ Public Class JobTests
         ' 05 秒で実行する(設定を読まなければ既定の 10 秒)
         Assert.InRange(objWatch.Elapsed.TotalSeconds, 3, 8)
         Assert.Empty(Directory.GetFileSystemEntries(mTemp))
-        Dim strLog = File.ReadAllText(mAppDataFile("obviLor", "aldafenTempFolderCleanLog(User).txt"))
-        Assert.Contains(vbTab & "Delete Count:1" & vbTab & "Delete Size:3 byte", strLog)
+        Assert.Contains(vbTab & "Delete Count:1" & vbTab & "Delete Size:3 byte", mReadLog("aldafenTempFolderCleanLog(User).txt").Last())
     End Sub
 
     <Fact>
