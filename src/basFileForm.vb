@@ -83,7 +83,7 @@ Module basFileForm
 	''' <remarks></remarks>
 	Public Function pCreateApp2SendTo(Optional ByVal strLinkAdd As String = "", _
 			Optional ByVal strCommand As String = "") As eRetCode
-		Dim strRet As eRetCode = eRetCode.failed
+		Dim eRet As eRetCode = eRetCode.failed
 		Dim strShortCutFolder As String = ""
 		Dim strExeFileName As String = ""
 		Dim strShortFileName As String = ""
@@ -113,13 +113,13 @@ Module basFileForm
 
 				.Save()
 			End With
-			strRet = eRetCode.ok
+			eRet = eRetCode.ok
 		Catch exErr As Exception
 			MsgBox("スタートアップ登録に失敗しました." & vbCrLf + " " + exErr.Message + vbCrLf + "のエラーがありました.", _
 				   MsgBoxStyle.Critical, "確認")
 		End Try
 
-		pCreateApp2SendTo = strRet
+		pCreateApp2SendTo = eRet
 	End Function
 
 	''' <summary>

@@ -58,7 +58,7 @@ Module basStartUp
 	''' <returns></returns>
 	''' <remarks></remarks>
 	Public Function pCreateStatUp(Optional ByVal strCommand As String = "") As eRetCode
-		Dim strRet As eRetCode = eRetCode.failed
+		Dim eRet As eRetCode = eRetCode.failed
 
 		Dim strShortCutFolder As String = ""
 		Dim strExeFileName As String = ""
@@ -79,12 +79,12 @@ Module basStartUp
 				.Save()
 			End With
 
-			strRet = eRetCode.ok
+			eRet = eRetCode.ok
 		Catch exErr As Exception
 			MsgBox("スタートアップ登録に失敗しました." & vbCrLf + " " + exErr.Message + vbCrLf + "のエラーがありました.", _
 				   MsgBoxStyle.Critical, "確認")
 		End Try
 
-		pCreateStatUp = strRet
+		pCreateStatUp = eRet
 	End Function
 End Module

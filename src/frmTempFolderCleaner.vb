@@ -58,10 +58,10 @@ Public Class frmTempFolderCleaner
     End Sub
 
     Private Sub CmdOpenTempFolder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmdOpenTempFolder.Click
-        Dim varPath As String = pGetPath2Temp()
+        Dim strPath As String = pGetPath2Temp()
 
-        If varPath <> "" Then
-            Process.Start(varPath)
+        If strPath <> "" Then
+            Process.Start(strPath)
         End If
 
         If Me.ChkDelSystempTempPath.Checked = True Then
@@ -70,15 +70,15 @@ Public Class frmTempFolderCleaner
                 MsgBox("システム共通Tempフォルダ取得に失敗しました." & vbCrLf _
                         & "参照権限が不足しているようです.", MsgBoxStyle.Critical, "確認")
             Else
-                varPath = Me.lblPathTempSystem.Text
-                Process.Start(varPath)
+                strPath = Me.lblPathTempSystem.Text
+                Process.Start(strPath)
             End If
 
         End If
 
         If Me.ChkInternetChache.Checked = True Then
-            varPath = pGetPath2InternetCache()
-            Process.Start(varPath)
+            strPath = pGetPath2InternetCache()
+            Process.Start(strPath)
         End If
 
     End Sub
@@ -149,19 +149,19 @@ Public Class frmTempFolderCleaner
     Private Sub frmFileDel_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         If Me.mActiveForm = True Then Exit Sub
 
-        Dim intFrUnit As Integer = 0
-        Dim strSplit() As String
+        Dim intWaitSecond As Integer = 0
+        Dim strArgs() As String
         Dim i As Integer
         Dim bolFind As Boolean = False
 
         mActiveForm = False
 
-        strSplit = System.Environment.GetCommandLineArgs
+        strArgs = System.Environment.GetCommandLineArgs
 
         ' Every argument is checked case-insensitively for the same switch that CmdReg_Click
         ' registers for startup.
-        For i = 0 To UBound(strSplit)
-            If UCase(strSplit(i)) = "/S:AUTO" Then
+        For i = 0 To UBound(strArgs)
+            If UCase(strArgs(i)) = "/S:AUTO" Then
                 bolFind = True
                 Exit For
             End If
@@ -172,12 +172,12 @@ Public Class frmTempFolderCleaner
 
             ' A value that does not parse as a number gives 0 and falls back to 10 seconds. The
             ' cap means the listed "90" runs after 60 seconds.
-            intFrUnit = CInt(pIn2Numeric(Me.CmbNum.Text))
+            intWaitSecond = CInt(pIn2Numeric(Me.CmbNum.Text))
 
-            If intFrUnit = 0 Then intFrUnit = 10
-            If intFrUnit > 60 Then intFrUnit = 60
+            If intWaitSecond = 0 Then intWaitSecond = 10
+            If intWaitSecond > 60 Then intWaitSecond = 60
 
-            datNextTime = DateAdd("s", intFrUnit, Now)
+            datNextTime = DateAdd("s", intWaitSecond, Now)
 
             mIntSa = CInt(DateDiff(DateInterval.Second, Now, datNextTime))
             Me.CmdStartDel.Text = "削除実行まで、     " & mIntSa.ToString & " 秒です...  "
@@ -294,14 +294,14 @@ Public Class frmTempFolderCleaner
 #Region "処理"
     Private Sub RunDelFile()
         '２．Temp削除
-        Dim varPath As String = pGetPath2Temp()
-        Call DelPathFiles(varPath, False, False)
+        Dim strPath As String = pGetPath2Temp()
+        Call DelPathFiles(strPath, False, False)
         Call PutDeleteLog(eMode.UserTemp)
 
         If Me.ChkDelSystempTempPath.Checked = True Then
             If IsNull(Me.lblPathTempSystem.Text, True) = False Then
-                varPath = Me.lblPathTempSystem.Text
-                Call DelPathFiles(varPath, False, False)
+                strPath = Me.lblPathTempSystem.Text
+                Call DelPathFiles(strPath, False, False)
                 Call PutDeleteLog(eMode.SystemTemp)
 
             End If
@@ -314,8 +314,8 @@ Public Class frmTempFolderCleaner
 
         ' The internet cache counts are not logged and are reset by the next run.
         If Me.ChkInternetChache.Checked = True Then
-            varPath = pGetPath2InternetCache()
-            Call DelPathFiles(varPath, False, False)
+            strPath = pGetPath2InternetCache()
+            Call DelPathFiles(strPath, False, False)
         End If
         '-----------------------------------------------------------------------------------
 
@@ -383,7 +383,7 @@ Public Class frmTempFolderCleaner
     End Sub
     '指定ファイルを削除する
     Private Function DelFile(ByVal strFile As String) As eRetCode
-        Dim lngFileSize As Double = 0
+        Dim dblFileSize As Double = 0
 
         If System.IO.File.Exists(strFile) = True Then
             Try
@@ -391,7 +391,7 @@ Public Class frmTempFolderCleaner
 
                 ' The size must be read before the delete. If it cannot be read, a successful
                 ' delete still counts with 0 bytes.
-                lngFileSize = objFInfo.Length
+                dblFileSize = objFInfo.Length
             Catch ex As Exception
             End Try
         End If
@@ -405,7 +405,7 @@ Public Class frmTempFolderCleaner
                 DelFile = eRetCode.failed
             Else
                 mDeleteCount += 1
-                mDelFileSize += lngFileSize
+                mDelFileSize += dblFileSize
             End If
         Catch ex As Exception
             DelFile = eRetCode.failed
@@ -486,7 +486,7 @@ Public Class frmTempFolderCleaner
 
 #Region " ユーザー設定項目 "
     'ユーザー設定項目を取得・保存する
-    Private Sub GetSaveSetting(ByVal bolGet As eGetSave)
+    Private Sub GetSaveSetting(ByVal eGetSaveMode As eGetSave)
         Dim strBasePath As String = ""
         Dim intCnt As Integer = 0           '検索開始位置
         Dim strLine As String               '読み込み行データ
@@ -500,7 +500,7 @@ Public Class frmTempFolderCleaner
         strIniFile = pAdd_PathFile(strBasePath, "obviLor.ini")
         '---------------------------------------------------------------------
 
-        If bolGet = eGetSave.eGet Then
+        If eGetSaveMode = eGetSave.eGet Then
             '存在チェック
             If System.IO.File.Exists(strIniFile) Then
                 'ＳｔｒｅａｍＲｅａｄｅｒを取得する
