@@ -342,7 +342,7 @@ Public Class frmTempFolderCleaner
 
             For i = 0 To UBound(files)
                 '一つずつファイル名を取り出す 
-                strFile = files(i).ToString()
+                strFile = files(i)
 
                 Call DelFile(strFile)
             Next i
@@ -370,7 +370,7 @@ Public Class frmTempFolderCleaner
 
                     For i = 0 To UBound(files2)
                         '一つずつファイル名を取り出す 
-                        strFile = files2(i).ToString()
+                        strFile = files2(i)
 
                         Call DelFile(strFile)
 
@@ -418,7 +418,6 @@ Public Class frmTempFolderCleaner
         Dim strPath As String = ""
         Dim strFile As String = ""
         Dim strData As String = ""
-        Dim bolMake As Boolean = False
         Dim strTitle As String = ""
         Dim strFolderTempMode As String = ""
 
@@ -449,19 +448,16 @@ Public Class frmTempFolderCleaner
 
         ' The header is written only when the log file is created. Every run appends one line.
         If Not System.IO.File.Exists(strFile) Then
-            bolMake = True
 
             Using objWriter As StreamWriter = New StreamWriter(strFile, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
                 Try
-                    If bolMake = True Then
-                        objWriter.WriteLine("#-------------------------------")
-                        objWriter.WriteLine("#TempFolder Cleaner")
-                        objWriter.WriteLine("#Date:" & Format(Now, "yyyy/MM/dd HH:mm:ss"))
-                        objWriter.WriteLine(strTitle)
-                        objWriter.WriteLine("#Folder:" & strFolderTempMode)
-                        objWriter.WriteLine("#-------------------------------")
-                    End If
+                    objWriter.WriteLine("#-------------------------------")
+                    objWriter.WriteLine("#TempFolder Cleaner")
+                    objWriter.WriteLine("#Date:" & Format(Now, "yyyy/MM/dd HH:mm:ss"))
+                    objWriter.WriteLine(strTitle)
+                    objWriter.WriteLine("#Folder:" & strFolderTempMode)
+                    objWriter.WriteLine("#-------------------------------")
                 Catch ex1 As MissingMethodException
                 Catch ex2 As Exception
                 End Try
