@@ -48,7 +48,7 @@ Module basFileForm
 	''' <summary>
 	''' フォルダ選択ダイアログ表示
 	''' </summary>
-	''' <param name="strTitle">对象(初期値：フォルダを選択して下さい.)</param>
+	''' <param name="strTitle">タイトル(初期値：フォルダを選択して下さい.)</param>
 	''' <param name="strDefPath">初期表示パス(省略可)</param>
 	''' <param name="bolNewFolder">デフォルト[false] ボタンを表示する(true)、しない(false)</param>
 	''' <returns>選択されたパスを返す（「Cancel」で空白を返す）</returns>
@@ -57,18 +57,15 @@ Module basFileForm
 		Dim strBuf As String = ""
 		Dim fbdDir As New FolderBrowserDialog
 
-		fbdDir.Description = strTitle	'说明
+		fbdDir.Description = strTitle	'説明
 
-		If strDefPath = "" Then
-			strDefPath = ""
-		End If
 		fbdDir.SelectedPath = strDefPath    'デフォルトディレクトリ
 
-		fbdDir.ShowNewFolderButton = bolNewFolder	'“新建文件夹”按钮
+		fbdDir.ShowNewFolderButton = bolNewFolder	'「新しいフォルダーの作成」ボタン
 
 		' Cancel leaves strBuf empty, so the caller gets "".
 		If fbdDir.ShowDialog() = DialogResult.OK Then
-			strBuf = fbdDir.SelectedPath			'选择目录设定
+			strBuf = fbdDir.SelectedPath			'選択したフォルダを取得
 		End If
 		' The path has already been copied into strBuf, so the dialog can be disposed before
 		' returning.

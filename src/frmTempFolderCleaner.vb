@@ -9,7 +9,7 @@ Public Class frmTempFolderCleaner
     Public mActiveForm As Boolean = False
 
     ''' <summary>
-    ''' Double keeps the byte total from overflowing Integer. At 410, for example, 1234567 is logged
+    ''' Double keeps the byte total from overflowing Integer. In PutDeleteLog, for example, 1234567 is logged
     ''' as "1,234,567 byte".
     ''' </summary>
     Dim mDeleteCount As Double = 0      '削除したファイル数
