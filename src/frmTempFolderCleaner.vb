@@ -448,7 +448,6 @@ Public Class frmTempFolderCleaner
 
         ' The header is written only when the log file is created. Every run appends one line.
         If Not System.IO.File.Exists(strFile) Then
-
             Using objWriter As StreamWriter = New StreamWriter(strFile, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
                 Try
